@@ -137,7 +137,7 @@ Conclude:
     Private Sub LeggeComunicati(Com1 As String, Com2 As String)
         ' Richiede notizie da scaricare
         If Com1 = "0" Then GoTo Secondo
-        Dim CmFile As String = CartellaProg & "\InfoTutti.Rtf"
+        Dim CmFile As String = IO.Path.Combine(CartellaProg, "InfoTutti.Rtf")
         If IO.File.Exists(CmFile) Then
             Dim objReader As New System.IO.StreamReader(CmFile)
             Dim SChk As String = objReader.ReadToEnd
@@ -160,7 +160,7 @@ Conclude:
 
 Secondo:
 10:     If Com2 = "0" Then Exit Sub
-        CmFile = CartellaProg & "\InfoProg.Rtf"
+        CmFile = IO.Path.Combine(CartellaProg, "InfoProg.Rtf")
         If IO.File.Exists(CmFile) Then
             Dim objReader As New System.IO.StreamReader(CmFile)
             Dim SChk As String = objReader.ReadToEnd
@@ -194,6 +194,8 @@ Secondo:
     End Sub
 
     Private Sub ChiudeApplicazione(ByVal NonConnesso As Boolean)
+        Static InChiusura As Boolean ' Application.Exit rilancia FormClosing: la chiamata annidata non fa nulla
+        If InChiusura Then Exit Sub Else InChiusura = True
         If NonConnesso Then IO.File.Create("C:\CodiciProgrammiObneNix\123455")
         Dim NomeFile As String = "C:\CodiciProgrammiObneNix\12345"
         If IO.File.Exists(NomeFile) Then IO.File.Delete(NomeFile)
@@ -271,22 +273,22 @@ Secondo:
             End Using
 
             'Leggere la versione del file txt e correggerla e mostro il file note
-            Dim SR As System.IO.StreamReader = IO.File.OpenText(DirTemp & "\comune")
+            Dim SR As System.IO.StreamReader = IO.File.OpenText(IO.Path.Combine(DirTemp, "comune"))
             Dim Comune As String = SR.ReadLine
             SR.Close()
-            IO.File.Delete(DirTemp & "\comune")
-            NomeDbCorretto = C(0) & "\Comuni\" & Comune
-            If Not PercorsoInterno(C(0) & "\Comuni", NomeDbCorretto) Then
+            IO.File.Delete(IO.Path.Combine(DirTemp, "comune"))
+            NomeDbCorretto = IO.Path.Combine(C(0), "Comuni", Comune)
+            If Not PercorsoInterno(IO.Path.Combine(C(0), "Comuni"), NomeDbCorretto) Then
                 Throw New IO.IOException("Nome del comune non valido: " & Comune)
             End If
             If Not IO.Directory.Exists(NomeDbCorretto) Then IO.Directory.CreateDirectory(NomeDbCorretto)
             NomeFileComune = C(2)
             C(2) = C(2).ToLower.Replace(".zip", ".txt")
 
-            If IO.File.Exists(NomeDbCorretto & "\00.txt") Then IO.File.Delete(NomeDbCorretto & "\00.txt")
-            IO.File.Move(DirTemp & "\" & C(2), NomeDbCorretto & "\00.txt")
-            If IO.File.Exists(NomeDbCorretto & "\logo.txt") Then IO.File.Delete(NomeDbCorretto & "\logo.txt")
-            IO.File.Move(DirTemp & "\logo.txt", NomeDbCorretto & "\logo.txt")
+            If IO.File.Exists(IO.Path.Combine(NomeDbCorretto, "00.txt")) Then IO.File.Delete(IO.Path.Combine(NomeDbCorretto, "00.txt"))
+            IO.File.Move(IO.Path.Combine(DirTemp, C(2)), IO.Path.Combine(NomeDbCorretto, "00.txt"))
+            If IO.File.Exists(IO.Path.Combine(NomeDbCorretto, "logo.txt")) Then IO.File.Delete(IO.Path.Combine(NomeDbCorretto, "logo.txt"))
+            IO.File.Move(IO.Path.Combine(DirTemp, "logo.txt"), IO.Path.Combine(NomeDbCorretto, "logo.txt"))
 
             IO.File.Delete(IngObneNix & NomeFileComune)
         End If

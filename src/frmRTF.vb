@@ -1,0 +1,3 @@
+Public Class frmRTF
+
+End Class
