@@ -44,7 +44,7 @@ Public Class Prova
     ' Id della finestra X il cui nome risponde all'espressione, atteso fino a 30 s; "" se non compare.
     Public Function Finestra(ByVal Nome As String) As String
         For i As Integer = 1 To 60
-            Dim Id As String = Xdotool("search --name """ & Nome & """").Split(ControlChars.Lf)(0)
+            Dim Id As String = Xdotool("search --onlyvisible --name """ & Nome & """").Split(ControlChars.Lf)(0)
             If Id <> "" Then Return Id
             Threading.Thread.Sleep(500)
         Next
@@ -58,6 +58,16 @@ Public Class Prova
     ' Il programma è terminato da sé, senza errori.
     Public Function Terminato() As Boolean
         Return Processo.WaitForExit(30000) AndAlso Processo.ExitCode = 0
+    End Function
+
+    ' Gli URL che lo stand-in del browser ha ricevuto, attesi fino a 30 s.
+    Public Function Browser() As String
+        Dim Registro As String = Path.Combine(Lavoro, "browser.log")
+        For i As Integer = 1 To 60
+            If File.Exists(Registro) Then Return File.ReadAllText(Registro)
+            Threading.Thread.Sleep(500)
+        Next
+        Return ""
     End Function
 
     Public Function Flag(ByVal Nome As String) As Boolean
