@@ -15,12 +15,11 @@ Public Class Prova
     End Sub
 
     ' Scrive un file del sito (percorso URL) o della cartella di lavoro.
-    Public Function Scrive(ByVal Cartella As String, ByVal Percorso As String, ByVal Testo As String) As String
+    Public Sub Scrive(ByVal Cartella As String, ByVal Percorso As String, ByVal Testo As String)
         Dim NomeFile As String = Path.Combine(Cartella, Percorso)
         Directory.CreateDirectory(Path.GetDirectoryName(NomeFile))
         File.WriteAllText(NomeFile, Testo)
-        Return NomeFile
-    End Function
+    End Sub
 
     Public Sub Avvia(ByVal Argomenti As String, Optional ByVal ConServer As Boolean = True)
         Dim Base As String = AppDomain.CurrentDomain.BaseDirectory
@@ -52,7 +51,9 @@ Public Class Prova
     End Function
 
     Public Sub Clicca(ByVal Nome As String)
-        Xdotool("mousemove --window " & Finestra(Nome) & " 20 8 click 1")
+        Dim Id As String = Finestra(Nome)
+        Assert.NotEqual("", Id)
+        Xdotool("mousemove --window " & Id & " 20 8 click 1")
     End Sub
 
     ' Il programma è terminato da sé, senza errori.
