@@ -1,4 +1,6 @@
 Public Class TestVersione
+    Private Const NuovaParcelleS12 As String = "0" & vbLf & "parc2 5.3.1 ;0" & vbLf
+
     ' Avvia il controllo di versione di Programma (cartella "prog" della prova) sul versione.txt dato.
     Private Shared Function Avviso(ByVal P As Prova, ByVal VersioneTxt As String, ByVal Programma As String, ByVal Versione As String) As String
         P.Scrive(P.Sito, "software-ingegneri/versione.txt", VersioneTxt)
@@ -14,7 +16,8 @@ Public Class TestVersione
         Using P As New Prova
             P.Scrive(P.Sito, "software-ingegneri/comunicato.rtf", "{\rtf1 7 Comunicato per tutti\par}")
             P.Scrive(P.Sito, "software-ingegneri/ParcelleS12.rtf", "{\rtf1 3 Comunicato ParcelleS12\par}")
-            Dim Prog As String = Avviso(P, "7" & vbLf & "parc2 5.3.1 ;3" & vbLf, "ParcelleS12", "5.3.0")
+            Dim VersioneTxt As String = "7" & vbLf & "parc2 5.3.1 ;3" & vbLf
+            Dim Prog As String = Avviso(P, VersioneTxt, "ParcelleS12", "5.3.0")
             Assert.NotEqual("", P.Finestra("^Nuova Versione del Programma .ParcelleS12.$"))
             Assert.NotEqual("", P.Finestra("^CHIUDE QUESTO AVVISO e ritorna a ParcelleS12 SENZA"))
             Assert.Equal("", P.Xdotool("search --onlyvisible --name ^JalreNex$"))
@@ -26,7 +29,7 @@ Public Class TestVersione
 
             ' Le copie cominciano con i loro marcatori: non si scaricano di nuovo.
             While P.Server.Richieste.TryDequeue(Nothing) : End While
-            P.Avvia("mario 5.3.0," & Path.Combine(Prog, "ParcelleS12.exe"))
+            Avviso(P, VersioneTxt, "ParcelleS12", "5.3.0")
             Assert.NotEqual("", P.Finestra("^Nuova Versione del Programma"))
             Assert.Equal({"software-ingegneri/versione.txt", "software-ingegneri/ComunicatoParcelle.rtf"}, P.Server.Richieste.ToArray())
         End Using
@@ -52,7 +55,7 @@ Public Class TestVersione
     <Fact>
     Public Sub ApreIlSitoPerScaricare()
         Using P As New Prova
-            Avviso(P, "0" & vbLf & "parc2 5.3.1 ;0" & vbLf, "ParcelleS12", "5.3.0")
+            Avviso(P, NuovaParcelleS12, "ParcelleS12", "5.3.0")
             P.Clicca("^APRE il sito")
             Assert.True(P.Terminato())
             Assert.True(P.Flag("123456"))
@@ -64,7 +67,7 @@ Public Class TestVersione
     Public Sub ChiudeLAvvisoSenzaAggiornare()
         Using P As New Prova
             P.Scrive(P.Lavoro, "C:\CodiciProgrammiObneNix\12345", "")
-            Avviso(P, "0" & vbLf & "parc2 5.3.1 ;0" & vbLf, "ParcelleS12", "5.3.0")
+            Avviso(P, NuovaParcelleS12, "ParcelleS12", "5.3.0")
             P.Clicca("^CHIUDE QUESTO")
             Assert.True(P.Terminato())
             Assert.False(P.Flag("12345"))
@@ -74,7 +77,7 @@ Public Class TestVersione
     <Fact>
     Public Sub StoricoAggiornamentiApreIComunicatiERestaAperto()
         Using P As New Prova
-            Avviso(P, "0" & vbLf & "parc2 5.3.1 ;0" & vbLf, "ParcelleS12", "5.3.0")
+            Avviso(P, NuovaParcelleS12, "ParcelleS12", "5.3.0")
             Dim Modulo As String = P.Finestra("^AVVISO da")
             P.Xdotool("mousemove --window " & P.Finestra("^Dettagli ultimo") & " 20 60 click 1")
             P.Xdotool("key --window " & Modulo & " shift+Tab Return")
