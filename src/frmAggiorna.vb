@@ -103,7 +103,7 @@ Public Class frmAggiorna
                 Dim RispostaCorr As String = ""
                 Dim Comunicati As String = ""
                 RispostaCorr = SR.ReadLine()
-                Do While True
+                Do Until SR.EndOfStream
                     Risposta = SR.ReadLine()
                     Risposta = System.Text.RegularExpressions.Regex.Replace(Risposta, "\s+", " ")
 
@@ -116,6 +116,7 @@ Public Class frmAggiorna
                     End If
                 Loop
                 SR.Close()
+                If MyArray(0) Is Nothing Then DaAggiornare = True : GoTo Conclude
                 Comunicati = Risposta.Split(";"c)(1)
                 LeggeComunicati(RispostaCorr, Comunicati)
 
@@ -127,7 +128,7 @@ Public Class frmAggiorna
                     Exit Sub
                 End If
             Catch ex As Exception
-
+                DaAggiornare = True
             End Try
         End If
 Conclude:

@@ -49,6 +49,14 @@ Public Class TestVersione
             Avviso(P, VersioneTxt, "ParcelleS14", "6.0.0")
             Assert.True(P.Terminato())
             Assert.False(P.Flag("VersioneS12"))
+
+            ' Un versione.txt senza la riga del programma, o con una riga senza ";", non dice che è aggiornato.
+            For Each Sbagliato As String In {VersioneTxt, "0" & vbLf & "comp 6.0.1" & vbLf}
+                Avviso(P, Sbagliato, "CompWord", "6.0.0")
+                Assert.True(P.Terminato())
+                Assert.True(P.Flag("123455"))
+                File.Delete(Path.Combine(P.Lavoro, "C:\CodiciProgrammiObneNix\123455"))
+            Next
         End Using
     End Sub
 
