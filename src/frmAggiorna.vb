@@ -132,7 +132,7 @@ Public Class frmAggiorna
             End Try
         End If
 Conclude:
-10:     ChiudeApplicazione(DaAggiornare)
+        ChiudeApplicazione(DaAggiornare)
     End Sub
 
     Private Sub LeggeComunicati(Com1 As String, Com2 As String)
@@ -160,7 +160,7 @@ Conclude:
         End Try
 
 Secondo:
-10:     If Com2 = "0" Then Exit Sub
+        If Com2 = "0" Then Exit Sub
         CmFile = IO.Path.Combine(CartellaProg, "InfoProg.Rtf")
         If IO.File.Exists(CmFile) Then
             Dim objReader As New System.IO.StreamReader(CmFile)
