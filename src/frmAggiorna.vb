@@ -120,7 +120,7 @@ Public Class frmAggiorna
                 Comunicati = Risposta.Split(";"c)(1)
                 LeggeComunicati(RispostaCorr, Comunicati)
 
-                If Comando = "parc3" And MyArray(1) <> Versione Then : IO.File.Create("C:\CodiciProgrammiObneNix\VersioneS12").Close() : End If
+                If Comando = "parc3" And MyArray(1) <> Versione Then IO.File.Create("C:\CodiciProgrammiObneNix\VersioneS12").Close()
 
                 If Parametri <> MyArray(0) Then
                     Button1.Text = Button1.Text.Replace("al programma", "a " & NomeProgetto)
