@@ -85,7 +85,7 @@ Public Class frmAggiorna
         If Not My.Computer.Network.IsAvailable Then
             DaAggiornare = True
         Else
-            FileDbVersioni = "C:\CodiciProgrammiObneNix\versione.txt"
+            FileDbVersioni = IngObneNix & "versione.txt"
             If IO.File.Exists(FileDbVersioni) Then IO.File.Delete(FileDbVersioni)
             Try
                 My.Computer.Network.DownloadFile("http://www.softwareupdates.example/software-ingegneri/versione.txt", FileDbVersioni, "", "", False, 5000, True)
@@ -120,7 +120,7 @@ Public Class frmAggiorna
                 Comunicati = Risposta.Split(";"c)(1)
                 LeggeComunicati(RispostaCorr, Comunicati)
 
-                If Comando = "parc3" And MyArray(1) <> Versione Then IO.File.Create("C:\CodiciProgrammiObneNix\VersioneS12").Close()
+                If Comando = "parc3" And MyArray(1) <> Versione Then IO.File.Create(IngObneNix & "VersioneS12").Close()
 
                 If Parametri <> MyArray(0) Then
                     Button1.Text = Button1.Text.Replace("al programma", "a " & NomeProgetto)
@@ -185,7 +185,7 @@ Secondo:
     End Sub
 
     Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
-        Dim F As IO.FileStream = IO.File.Create("C:\CodiciProgrammiObneNix\123456")
+        Dim F As IO.FileStream = IO.File.Create(IngObneNix & "123456")
         F.Close()
         System.Diagnostics.Process.Start("http://www.softwareupdates.example/software-ingegneri/download.asp")
         ChiudeApplicazione(False)
@@ -197,8 +197,8 @@ Secondo:
     Private Sub ChiudeApplicazione(ByVal NonConnesso As Boolean)
         Static InChiusura As Boolean ' Application.Exit rilancia FormClosing: la chiamata annidata non fa nulla
         If InChiusura Then Exit Sub Else InChiusura = True
-        If NonConnesso Then IO.File.Create("C:\CodiciProgrammiObneNix\123455")
-        Dim NomeFile As String = "C:\CodiciProgrammiObneNix\12345"
+        If NonConnesso Then IO.File.Create(IngObneNix & "123455")
+        Dim NomeFile As String = IngObneNix & "12345"
         If IO.File.Exists(NomeFile) Then IO.File.Delete(NomeFile)
         Application.Exit()
         End
@@ -228,7 +228,7 @@ Secondo:
         End Select
     End Sub
     Private Sub LinkLabel2_LinkClicked(sender As System.Object, e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel2.LinkClicked
-        Dim FlgCaricaNote As String = "C:\CodiciProgrammiObneNix\comunicato"
+        Dim FlgCaricaNote As String = IngObneNix & "comunicato"
         If IO.File.Exists(FlgCaricaNote) Then IO.File.Delete(FlgCaricaNote)
         Try
             Dim Comando As String = ""
@@ -261,7 +261,7 @@ Secondo:
     Public Sub EsplodeFileZip(ByVal FileZip As String, ByVal C() As String)
         Dim NomeFileComune As String = ""
         Dim NomeDbCorretto As String = ""
-        Dim DirTemp As String = "C:\CodiciProgrammiObneNix\Temp"
+        Dim DirTemp As String = IngObneNix & "Temp"
 
         If FileZip.ToLower.EndsWith(".zip") Then
             Using ZipFileObj As New ZipFile(FileZip)
