@@ -41,9 +41,8 @@ Public Class frmAggiorna
                 Dim PercorsoVersioniDb As String = "http://www.softwareupdates.example/download/" & C(1).Replace(" ", "-") & "/"
                 My.Computer.Network.DownloadFile(PercorsoVersioniDb & C(2), FileDbVersioni, "", "", False, 5000, True)
             Catch ex As Exception
-                Cmd = IngObneNix + C(2)
-                If Not IO.File.Exists(Cmd) Then
-                    IO.File.Create(Cmd)
+                If Not IO.File.Exists(FileDbVersioni) Then
+                    IO.File.Create(FileDbVersioni)
                 End If
                 MsgBox("Operazione non riuscita." & vbCrLf & vbCrLf & _
                        "Cause possibili:" & vbCrLf & _
