@@ -22,7 +22,7 @@ Public Class frmAggiorna
         Dim C() As String
         Dim Chiave As String
         Dim Versione As String = ""
-        Dim DaAggiornare As Boolean = False
+        Dim NonConnesso As Boolean = False
         Dim FileDbVersioni As String = ""
         If Cmd = "" Then
             MsgBox("Questo Programma non assolve ad alcuna funzione se utilizzato autonomamente.")
@@ -82,14 +82,14 @@ Public Class frmAggiorna
                       """"
         Parametri = C(0).Split(" "c)(1) 'PRENDE L'UTENTE X TROVARE LA SOTTOCHIAVE
         If Not My.Computer.Network.IsAvailable Then
-            DaAggiornare = True
+            NonConnesso = True
         Else
             FileDbVersioni = IngObneNix & "versione.txt"
             If IO.File.Exists(FileDbVersioni) Then IO.File.Delete(FileDbVersioni)
             Try
                 My.Computer.Network.DownloadFile("http://www.softwareupdates.example/software-ingegneri/versione.txt", FileDbVersioni, "", "", False, 5000, True)
             Catch ex As Exception
-                DaAggiornare = True
+                NonConnesso = True
                 GoTo Conclude
             End Try
             Try
@@ -115,7 +115,7 @@ Public Class frmAggiorna
                     End If
                 Loop
                 SR.Close()
-                If MyArray(0) Is Nothing Then DaAggiornare = True : GoTo Conclude
+                If MyArray(0) Is Nothing Then NonConnesso = True : GoTo Conclude
                 Comunicati = Risposta.Split(";"c)(1)
                 LeggeComunicati(RispostaCorr, Comunicati)
 
@@ -127,11 +127,11 @@ Public Class frmAggiorna
                     Exit Sub
                 End If
             Catch ex As Exception
-                DaAggiornare = True
+                NonConnesso = True
             End Try
         End If
 Conclude:
-        ChiudeApplicazione(DaAggiornare)
+        ChiudeApplicazione(NonConnesso)
     End Sub
 
     Private Sub LeggeComunicati(Com1 As String, Com2 As String)
