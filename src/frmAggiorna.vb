@@ -97,7 +97,7 @@ Public Class frmAggiorna
                 Dim Comando As String = ""
                 IndiceNomeProgramma(Comando) 'PROGRAMMA IN ESAME
                 Dim SR As New System.IO.StreamReader(FileDbVersioni)
-                Dim MyArray(1) As String
+                Dim VersioniServer(1) As String
                 Dim Risposta As String = ""
                 Dim RispostaCorr As String = ""
                 Dim Comunicati As String = ""
@@ -107,21 +107,21 @@ Public Class frmAggiorna
                     Risposta = System.Text.RegularExpressions.Regex.Replace(Risposta, "\s+", " ")
 
                     If Risposta.Contains("parc2") Then
-                        MyArray(1) = Risposta.Split(" "c)(1)
+                        VersioniServer(1) = Risposta.Split(" "c)(1)
                     End If
                     If Risposta.Contains(Comando) Then
-                        MyArray(0) = Risposta.Split(" "c)(1)
+                        VersioniServer(0) = Risposta.Split(" "c)(1)
                         Exit Do
                     End If
                 Loop
                 SR.Close()
-                If MyArray(0) Is Nothing Then NonConnesso = True : GoTo Conclude
+                If VersioniServer(0) Is Nothing Then NonConnesso = True : GoTo Conclude
                 Comunicati = Risposta.Split(";"c)(1)
                 LeggeComunicati(RispostaCorr, Comunicati)
 
-                If Comando = "parc3" And MyArray(1) <> Versione Then IO.File.Create(IngObneNix & "VersioneS12").Close()
+                If Comando = "parc3" And VersioniServer(1) <> Versione Then IO.File.Create(IngObneNix & "VersioneS12").Close()
 
-                If Parametri <> MyArray(0) Then
+                If Parametri <> VersioniServer(0) Then
                     Button1.Text = Button1.Text.Replace("al programma", "a " & NomeProgetto)
                     LinkLabel2_LinkClicked(Nothing, Nothing)
                     Exit Sub
